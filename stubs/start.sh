@@ -17,7 +17,9 @@ cp /bin/sleep WinSys
 mono "$root/stubs/UpdateServer/bin/Debug/net48/UpdateServer.exe" www "$port" & server=$!
 trap 'kill $server $old 2>/dev/null' EXIT
 echo "in $run: old WinSys runs as process $old"
-http_proxy=http://127.0.0.1:$port xvfb-run -a mono "$root/src/bin/Debug/net48/AutoUpdateWinSys.exe" && echo "updater exited: $?"
+code=0
+http_proxy=http://127.0.0.1:$port xvfb-run -a mono "$root/src/bin/Debug/net48/AutoUpdateWinSys.exe" || code=$?
+echo "updater exited: $code"
 wait $old || echo "old WinSys ended: $?"
 sleep 1
 ls -l "C:\\_temp\\WinSys.exe"
