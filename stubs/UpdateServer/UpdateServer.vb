@@ -1,8 +1,5 @@
 ' Stand-in for the update server: serves the files of a folder by the request's path.
 ' Usage: UpdateServer.exe FOLDER PORT. Reach it directly or as http_proxy=http://127.0.0.1:PORT.
-Imports System.IO
-Imports System.Net
-
 Module UpdateServer
     Sub Main(args As String())
         Dim listener As New HttpListener()
