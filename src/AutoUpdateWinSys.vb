@@ -9,23 +9,17 @@ Public Class AutoUpdateWinSys
             Dim webRequestor As HttpWebRequest = DirectCast(WebRequest.Create(downloadUrl), HttpWebRequest)
             webRequestor.Method = "GET"
             ' Lấy kết quả trả về
-            Dim response As HttpWebResponse = DirectCast(webRequestor.GetResponse(), HttpWebResponse)
-            'Lấy nguồn dữ liệu trả về để đọc
-            Dim strmResponsStream As Stream = response.GetResponseStream()
-            Dim rd As New StreamReader(strmResponsStream)
-            'Tạo file cần lưu
-            Dim strmOutputFile As New StreamWriter(localFile)
-            Dim line As String = rd.ReadLine
-            'Đọc toàn bộ dữ liệu trả về để ghi vào file
-            Do While line IsNot Nothing
-                strmOutputFile.WriteLine(line)
-                line = rd.ReadLine
-            Loop
-            rd.Close()
-            'Ghi file
-            strmOutputFile.Close()
+            Using response As HttpWebResponse = DirectCast(webRequestor.GetResponse(), HttpWebResponse)
+                'Lấy nguồn dữ liệu trả về để đọc
+                Dim strmResponsStream As Stream = response.GetResponseStream()
+                'Tạo file cần lưu
+                Using strmOutputFile As New FileStream(localFile, FileMode.Create)
+                    'Đọc toàn bộ dữ liệu trả về để ghi vào file
+                    strmResponsStream.CopyTo(strmOutputFile)
+                End Using
+            End Using
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     'Khai báo một số biến

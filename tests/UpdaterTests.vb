@@ -39,13 +39,13 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub DownloadFileWritesServedLinesAndNothingOn404()
+    Public Sub DownloadFileWritesServedLinesAndThrowsOn404()
         File.WriteAllLines(Path.Combine(dir, "www", "notes.txt"), {"first", "second", "third"})
         Serve(18471)
         Dim form As New AutoUpdateWinSys.AutoUpdateWinSys()
         form.DownloadFile(Path.Combine(dir, "notes.txt"), "http://127.0.0.1:18471/notes.txt")
         Assert.Equal({"first", "second", "third"}, File.ReadAllLines(Path.Combine(dir, "notes.txt")))
-        form.DownloadFile(Path.Combine(dir, "none.txt"), "http://127.0.0.1:18471/none.txt")
+        Assert.Throws(Of Net.WebException)(Sub() form.DownloadFile(Path.Combine(dir, "none.txt"), "http://127.0.0.1:18471/none.txt"))
         Assert.False(File.Exists(Path.Combine(dir, "none.txt")))
     End Sub
 
